@@ -1,0 +1,46 @@
+Imports System.Text
+
+Module basORCA_SyohoDay_Count
+    Public strTokumeiMode As String = "0"
+
+    Public Function Get_Sys() As Integer
+        Dim lngRtn As Integer
+        Dim lngRet As Integer = 0
+        Dim lngSize As Integer
+        Dim lngLen As Integer
+        Dim sbPath As New StringBuilder
+        Dim strIniFilePath As String
+        Dim strWork As String = ""
+        Dim strAppPath As String
+        Dim strWorkTokumeiFlg As String = ""
+
+        sbPath.Capacity = 256
+        strAppPath = basNetKyoutuu.Get_AppPath2()
+        ' Appending the separator only when missing joins the file name with exactly one
+        ' backslash.
+        If strAppPath.EndsWith("\") = False Then strAppPath = strAppPath & "\"
+        ' The settings file is the executable's name plus ".ini" in that folder.
+        strIniFilePath = strAppPath & basNetKyoutuu.Get_AppExeName2() & ".ini"
+
+        ' lngRtn is never assigned, so the Integer default of 0 is always returned.
+        Return lngRtn
+    End Function
+
+    Public Function Put_Sys() As Integer
+        Dim lngRtn As Integer = 0
+        Dim lngRet As Integer
+        Dim lngSize As Integer
+        Dim strIniFilePath As String
+        Dim strWork As String = ""
+        Dim strAppPath As String
+        Dim strWorkTokumeiFlg As String = ""
+
+        strAppPath = basNetKyoutuu.Get_AppPath2()
+        If strAppPath.EndsWith("\") = False Then strAppPath = strAppPath & "\"
+        strIniFilePath = strAppPath & basNetKyoutuu.Get_AppExeName2() & ".ini"
+
+        ' lngRet is never assigned, so this always returns 0.
+        Return lngRet
+    End Function
+
+End Module
