@@ -22,7 +22,17 @@ Module basORCA_SyohoDay_Count
         ' The settings file is the executable's name plus ".ini" in that folder.
         strIniFilePath = strAppPath & basNetKyoutuu.Get_AppExeName2() & ".ini"
 
-        ' lngRtn is never assigned, so the Integer default of 0 is always returned.
+        '匿名モード
+        lngSize = sbPath.Capacity
+        lngLen = GetPrivateProfileString("Option", "Tokumei", "0", sbPath, lngSize, strIniFilePath)
+        strWorkTokumeiFlg = sbPath.ToString(0, lngLen)
+        If strWorkTokumeiFlg = "1" Then
+            strTokumeiMode = "1"
+        Else
+            strTokumeiMode = "0"
+        End If
+        lngRtn = 0
+
         Return lngRtn
     End Function
 
@@ -39,7 +49,14 @@ Module basORCA_SyohoDay_Count
         If strAppPath.EndsWith("\") = False Then strAppPath = strAppPath & "\"
         strIniFilePath = strAppPath & basNetKyoutuu.Get_AppExeName2() & ".ini"
 
-        ' lngRet is never assigned, so this always returns 0.
+        strWorkTokumeiFlg = strTokumeiMode
+        lngRtn = WritePrivateProfileString("Option", "Tokumei", strWorkTokumeiFlg, strIniFilePath)
+        If lngRtn = 0 Then
+            lngRet = -1
+        Else
+            lngRet = 0
+        End If
+
         Return lngRet
     End Function
 

@@ -127,7 +127,7 @@ Public Class frmMain
 
             intRet = Get_Sys_ORCA2()
 
-            If System.IO.File.Exists(Get_AppPath & "\manual.pdf") = True Then
+            If System.IO.File.Exists(Get_AppPath2() & "\manual.pdf") = True Then
                 mnuHelpManual.Enabled = True
             Else
                 mnuHelpManual.Enabled = False
