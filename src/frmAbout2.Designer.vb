@@ -2,7 +2,6 @@
 Partial Class frmAbout2
     Inherits System.Windows.Forms.Form
 
-    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
@@ -14,12 +13,8 @@ Partial Class frmAbout2
         End Try
     End Sub
 
-    'Windows フォーム デザイナーで必要です。
     Private components As System.ComponentModel.IContainer
 
-    'メモ: 以下のプロシージャは Windows フォーム デザイナーで必要です。
-    'Windows フォーム デザイナーを使用して変更できます。  
-    'コード エディターを使って変更しないでください。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.lblProductName = New System.Windows.Forms.Label()
@@ -59,7 +54,6 @@ Partial Class frmAbout2
         Me.cmdOK.Size = New System.Drawing.Size(100, 34)
         Me.cmdOK.TabIndex = 3
         Me.cmdOK.Text = "OK"
-        Me.cmdOK.UseVisualStyleBackColor = True
         '
         'frmAbout2
         '

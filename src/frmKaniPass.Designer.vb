@@ -2,7 +2,6 @@
 Partial Class frmKaniPass
     Inherits System.Windows.Forms.Form
 
-    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
@@ -14,12 +13,8 @@ Partial Class frmKaniPass
         End Try
     End Sub
 
-    'Windows フォーム デザイナーで必要です。
     Private components As System.ComponentModel.IContainer
 
-    'メモ: 以下のプロシージャは Windows フォーム デザイナーで必要です。
-    'Windows フォーム デザイナーを使用して変更できます。  
-    'コード エディターを使って変更しないでください。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.lblMessage = New System.Windows.Forms.Label()
@@ -61,7 +56,6 @@ Partial Class frmKaniPass
         Me.cmdPass.Size = New System.Drawing.Size(130, 34)
         Me.cmdPass.TabIndex = 3
         Me.cmdPass.Text = "登録(&R)"
-        Me.cmdPass.UseVisualStyleBackColor = True
         '
         'Label2
         '
@@ -86,7 +80,6 @@ Partial Class frmKaniPass
         Me.cmdTrial.Size = New System.Drawing.Size(130, 34)
         Me.cmdTrial.TabIndex = 6
         Me.cmdTrial.Text = "試用で続ける(&T)"
-        Me.cmdTrial.UseVisualStyleBackColor = True
         '
         'frmKaniPass
         '

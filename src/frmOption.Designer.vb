@@ -2,7 +2,6 @@
 Partial Class frmOption
     Inherits System.Windows.Forms.Form
 
-    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
@@ -14,12 +13,8 @@ Partial Class frmOption
         End Try
     End Sub
 
-    'Windows フォーム デザイナーで必要です。
     Private components As System.ComponentModel.IContainer
 
-    'メモ: 以下のプロシージャは Windows フォーム デザイナーで必要です。
-    'Windows フォーム デザイナーを使用して変更できます。  
-    'コード エディターを使って変更しないでください。
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.chkTokumei = New System.Windows.Forms.CheckBox()
@@ -42,7 +37,6 @@ Partial Class frmOption
         Me.cmdOK.Size = New System.Drawing.Size(100, 34)
         Me.cmdOK.TabIndex = 1
         Me.cmdOK.Text = "OK"
-        Me.cmdOK.UseVisualStyleBackColor = True
         '
         'cmdCancel
         '
@@ -51,7 +45,6 @@ Partial Class frmOption
         Me.cmdCancel.Size = New System.Drawing.Size(100, 34)
         Me.cmdCancel.TabIndex = 2
         Me.cmdCancel.Text = "キャンセル"
-        Me.cmdCancel.UseVisualStyleBackColor = True
         '
         'frmOption
         '
