@@ -28,7 +28,7 @@ Partial Class frmOption
         Me.chkTokumei.Location = New System.Drawing.Point(24, 20)
         Me.chkTokumei.Name = "chkTokumei"
         Me.chkTokumei.TabIndex = 0
-        Me.chkTokumei.Text = "匿名モード(患者番号・氏名を伏せる)"
+        Me.chkTokumei.Text = "匿名モード"
         '
         'cmdOK
         '
