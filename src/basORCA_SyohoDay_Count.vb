@@ -5,12 +5,10 @@ Module basORCA_SyohoDay_Count
 
     Public Function Get_Sys() As Integer
         Dim lngRtn As Integer
-        Dim lngRet As Integer = 0
         Dim lngSize As Integer
         Dim lngLen As Integer
         Dim sbPath As New StringBuilder
         Dim strIniFilePath As String
-        Dim strWork As String = ""
         Dim strAppPath As String
         Dim strWorkTokumeiFlg As String = ""
 
@@ -39,9 +37,7 @@ Module basORCA_SyohoDay_Count
     Public Function Put_Sys() As Integer
         Dim lngRtn As Integer = 0
         Dim lngRet As Integer
-        Dim lngSize As Integer
         Dim strIniFilePath As String
-        Dim strWork As String = ""
         Dim strAppPath As String
         Dim strWorkTokumeiFlg As String = ""
 

@@ -196,14 +196,9 @@ Public Class frmMain
     End Sub
     Private Function Set_Data(strWWSQL As String) As Integer
         Dim intRet As Integer = 0
-        Dim intRow As Integer = 0
-        Dim strPrint As String
         Dim intRecordCount As Integer = 0
         Dim i As Integer
-        Dim intMei As Integer = 0
         Dim intCountMai As Integer = 0
-        Dim j As Integer = 0
-        Dim k As Integer = 0
         Dim strSex As String
         Dim strKaCode As String = ""
 
