@@ -28,7 +28,7 @@ Public Class frmMain
     Private Sub cmdSearch_Click(sender As Object, e As EventArgs) Handles cmdSearch.Click
 
         Dim intRet As Integer
-        Dim strSelect As String = ""
+        Dim strGroupSQL As String = ""
         Dim strOrder As String = ""
         Dim strSDay1 As String
         Dim strSDay2 As String
@@ -37,7 +37,7 @@ Public Class frmMain
         Dim strFromSQL As String
         Dim strWhereSQL As String
         Dim strKaSQL As String
-        Dim strDetailCdSQL As String
+        Dim strGainyuSQL As String
 
         strSDay1 = txtSDay1.Text.Replace("/", "").Trim
         strSDay2 = txtSDay2.Text.Replace("/", "").Trim
@@ -63,15 +63,15 @@ Public Class frmMain
             End If
         End If
 
-        strDetailCdSQL = ""
+        strGainyuSQL = ""
         If cmbGainyu.Text = "外来のみ" Then
-            strDetailCdSQL = " AND tbl_jyurrk.nyugaikbn='2'"
+            strGainyuSQL = " AND tbl_jyurrk.nyugaikbn='2'"
         ElseIf cmbGainyu.Text = "入院のみ" Then
-            strDetailCdSQL = " AND tbl_jyurrk.nyugaikbn='1'"
+            strGainyuSQL = " AND tbl_jyurrk.nyugaikbn='1'"
         End If
 
-        strSelect = " GROUP BY tbl_ptnum.ptnum, tbl_ptinf.ptid, tbl_ptinf.kananame, tbl_ptinf.name, tbl_ptinf.sex, tbl_ptinf.birthday, " _
-                  & "tbl_jyurrk.nyugaikbn,tbl_jyurrk.sryymd,tbl_jyurrk.sryka"
+        strGroupSQL = " GROUP BY tbl_ptnum.ptnum, tbl_ptinf.ptid, tbl_ptinf.kananame, tbl_ptinf.name, tbl_ptinf.sex, tbl_ptinf.birthday, " _
+                    & "tbl_jyurrk.nyugaikbn,tbl_jyurrk.sryymd,tbl_jyurrk.sryka"
 
         If optSort1.Checked = True Then
             strOrder = " ORDER BY tbl_jyurrk.nyugaikbn DESC,tbl_jyurrk.sryka,ptnum ,kananame"
@@ -79,7 +79,7 @@ Public Class frmMain
             strOrder = " ORDER BY tbl_jyurrk.nyugaikbn DESC,tbl_jyurrk.sryka,kananame"
         End If
 
-        intRet = Set_Data(strSelectSQL & strFromSQL & strWhereSQL & strKaSQL & strDetailCdSQL & strSelect & strOrder)
+        intRet = Set_Data(strSelectSQL & strFromSQL & strWhereSQL & strKaSQL & strGainyuSQL & strGroupSQL & strOrder)
 
     End Sub
 
@@ -189,12 +189,12 @@ Public Class frmMain
     End Sub
 
     Private Sub mnuToolORCA_Click(sender As Object, e As EventArgs) Handles mnuToolORCA.Click
-        Dim fOption As New frmORCASetting2_2
-        fOption.ShowInTaskbar = False
-        fOption.ShowDialog(Me)
-        fOption.Dispose()
+        Dim fORCASetting As New frmORCASetting2_2
+        fORCASetting.ShowInTaskbar = False
+        fORCASetting.ShowDialog(Me)
+        fORCASetting.Dispose()
     End Sub
-    Private Function Set_Data(strWWSQL As String) As Integer
+    Private Function Set_Data(strSQL As String) As Integer
         Dim intRet As Integer = 0
         Dim intRecordCount As Integer = 0
         Dim i As Integer
@@ -220,7 +220,7 @@ Public Class frmMain
 
             End With
 
-            intRet = Execute_QueryNpgSQL(strWWSQL, 1)
+            intRet = Execute_QueryNpgSQL(strSQL, 1)
 
             If NpgsqlDataRdr IsNot Nothing AndAlso NpgsqlDataRdr.HasRows Then
                 intRecordCount = -1
