@@ -252,20 +252,17 @@ Public Class frmMain
                         .Rows(intRecordCount).Cells(6).Value = ORCA_Get_KaName(strKaCode)
                         .Rows(intRecordCount).Cells(7).Value = CovertData_YYYYMMDD(NpgsqlDataRdr("sryymd").ToString.Trim, "")
 
-                        strKaCode = NpgsqlDataRdr("nai").ToString.Trim
-                        If strKaCode = "01" Then
+                        If NpgsqlDataRdr("nai").ToString.Trim = "01" Then
                             .Rows(intRecordCount).Cells(8).Value = "〇"
                         Else
                             .Rows(intRecordCount).Cells(8).Value = ""
                         End If
-                        strKaCode = NpgsqlDataRdr("ton").ToString.Trim
-                        If strKaCode = "01" Then
+                        If NpgsqlDataRdr("ton").ToString.Trim = "01" Then
                             .Rows(intRecordCount).Cells(9).Value = "〇"
                         Else
                             .Rows(intRecordCount).Cells(9).Value = ""
                         End If
-                        strKaCode = NpgsqlDataRdr("gai").ToString.Trim
-                        If strKaCode = "01" Then
+                        If NpgsqlDataRdr("gai").ToString.Trim = "01" Then
                             .Rows(intRecordCount).Cells(10).Value = "〇"
                         Else
                             .Rows(intRecordCount).Cells(10).Value = ""
