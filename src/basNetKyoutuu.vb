@@ -83,7 +83,7 @@ Module basNetKyoutuu
     End Function
 
     'yyyyMMdd → yyyy/MM/dd
-    Public Function CovertData_YYYYMMDD(strDate As String, strMode As String) As String
+    Public Function ConvertData_YYYYMMDD(strDate As String, strMode As String) As String
         If strDate.Length <> 8 Then Return strDate
         Return strDate.Substring(0, 4) & "/" & strDate.Substring(4, 2) & "/" & strDate.Substring(6, 2)
     End Function

@@ -250,7 +250,7 @@ Public Class frmMain
                         End If
                         strKaCode = NpgsqlDataRdr("sryka").ToString.Trim
                         .Rows(intRecordCount).Cells(6).Value = ORCA_Get_KaName(strKaCode)
-                        .Rows(intRecordCount).Cells(7).Value = CovertData_YYYYMMDD(NpgsqlDataRdr("sryymd").ToString.Trim, "")
+                        .Rows(intRecordCount).Cells(7).Value = ConvertData_YYYYMMDD(NpgsqlDataRdr("sryymd").ToString.Trim, "")
 
                         If NpgsqlDataRdr("nai").ToString.Trim = "01" Then
                             .Rows(intRecordCount).Cells(8).Value = "〇"

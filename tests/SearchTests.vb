@@ -90,7 +90,7 @@ Public Class SearchTests
     Public Sub Wareki_AtEraBoundaries_AndDateRules()
         Assert.Equal({"M45.07.29", "T01.07.30", "T15.12.24", "S01.12.25", "S64.01.07", "H01.01.08", "H31.04.30", "R01.05.01", "", "1970"},
                      {"19120729", "19120730", "19261224", "19261225", "19890107", "19890108", "20190430", "20190501", "", "1970"}.Select(AddressOf Convert_ORCADate_Wareki2))
-        Assert.Equal("2026/11/02", CovertData_YYYYMMDD("20261102", ""))
+        Assert.Equal("2026/11/02", ConvertData_YYYYMMDD("20261102", ""))
         Assert.Equal("12", Convert_Tokumei("12", 3, "X"))
     End Sub
 
